@@ -42,6 +42,27 @@ Public Class CTRL_GeneralAgrupaciones
         AddHandler comboChartType.SelectedIndexChanged, AddressOf comboBoxEdit2_SelectedIndexChanged
     End Sub
 
+    ''' <summary>
+    ''' Lists the chart types; the designer starts the combo on Line.
+    ''' </summary>
+    Private Sub LoadComboInformation()
+        comboChartType.Properties.Items.AddRange(New Object() {"Line", "Spline", "Area", "Bar", "Point", "Pie"})
+    End Sub
+
+    ''' <summary>
+    ''' The chart takes the view of the picked type.
+    ''' </summary>
+    Private Sub comboBoxEdit2_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Select Case comboChartType.Text
+            Case "Line" : chartControl1.SeriesTemplate.View = New DevExpress.XtraCharts.LineSeriesView()
+            Case "Spline" : chartControl1.SeriesTemplate.View = New DevExpress.XtraCharts.SplineSeriesView()
+            Case "Area" : chartControl1.SeriesTemplate.View = New DevExpress.XtraCharts.AreaSeriesView()
+            Case "Bar" : chartControl1.SeriesTemplate.View = New DevExpress.XtraCharts.SideBySideBarSeriesView()
+            Case "Point" : chartControl1.SeriesTemplate.View = New DevExpress.XtraCharts.PointSeriesView()
+            Case "Pie" : chartControl1.SeriesTemplate.View = New DevExpress.XtraCharts.PieSeriesView()
+        End Select
+    End Sub
+
     Private Sub checkEdit1_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles checkShowPointLabels.CheckedChanged
         Try
             ' Show/hide the point labels depending on the CheckBox's state: 

@@ -1,6 +1,6 @@
 Imports ZalmeRel.DataLayer
 Imports ZalmeRel.EntityObjects
-Imports NASA.PROCNASA.DataAccess
+Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace BusinessLayer
     Public Class CLS_InterfazSql_BAL

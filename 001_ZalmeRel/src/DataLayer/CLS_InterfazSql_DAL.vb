@@ -1,10 +1,10 @@
 Imports System.Data.SqlClient
 Imports System.Runtime.CompilerServices
-Imports NASA.PROCNASA
-Imports NASA.PROCNASA.DataAccess
-Imports NASA.PROCNASA.Funciones
+Imports LORVAVEX.PROCNASA
+Imports LORVAVEX.PROCNASA.DataAccess
+Imports LORVAVEX.PROCNASA.Funciones
 Imports System.Text
-Imports NASA.PROCNASA.BusinessLayer
+Imports LORVAVEX.PROCNASA.BusinessLayer
 
 
 Namespace DataLayer
@@ -202,7 +202,7 @@ Public Class CLS_InterfazSql_DAL
                 Filter = String.Format(" WHERE {0}", Filter)
             End If
 
-            Return NASA.PROCNASA.DataAccess.SqlHelper.ExecuteScalar(String.Format("select count(*) from {0} {1}", Vista, Filter), _ConnectionString)
+            Return LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar(String.Format("select count(*) from {0} {1}", Vista, Filter), _ConnectionString)
 
         Catch ex As Exception
             Throw New Exception(String.Format("GetCFDIByRange: {0}", ex.Message))
@@ -303,7 +303,7 @@ Public Class CLS_InterfazSql_DAL
                                 )
                                 end")
             strSQL.AppendLine("select * from [GConfigVistas]")
-            Return SqlHelper.ExecuteDatatable(strSQL.ToString(), _ConnectionString, 600)
+            Return SqlHelper.ExecuteDatatable(strSQL.ToString(), Me.ConnectionString, 600)
         Catch ex As Exception
             Throw New Exception(String.Format("CeateTableConfigVista: {0}", ex.Message))
         End Try

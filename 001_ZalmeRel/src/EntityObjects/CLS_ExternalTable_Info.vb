@@ -159,11 +159,11 @@ Public Class CLS_ExternalTable_Info
                 For Each item In Me.ServerConfig
                     If item IsNot Nothing Then
                         With item
-                            .Server = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.Server)
-                            .UserName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.UserName)
-                            .Password = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.Password)
-                            .DataBaseName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.DataBaseName)
-                            .TableName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.TableName)
+                            .Server = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.Server)
+                            .UserName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.UserName)
+                            .Password = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.Password)
+                            .DataBaseName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.DataBaseName)
+                            .TableName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Encrypt(.TableName)
                         End With
                     End If
                 Next
@@ -183,11 +183,11 @@ Public Class CLS_ExternalTable_Info
                 For Each item In Me.ServerConfig
                     If item IsNot Nothing Then
                         With item
-                            .Server = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.Server)
-                            .UserName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.UserName)
-                            .Password = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.Password)
-                            .DataBaseName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.DataBaseName)
-                            .TableName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.TableName)
+                            .Server = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.Server)
+                            .UserName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.UserName)
+                            .Password = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.Password)
+                            .DataBaseName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.DataBaseName)
+                            .TableName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.TableName)
                         End With
                     End If
                 Next
@@ -260,11 +260,11 @@ Public Class CLS_ExternalTable_Info
                 For Each item In CLS_ExternalTable_Info_response.serverConfigField
                     If item IsNot Nothing Then
                         With item
-                            .Server = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.Server)
-                            .UserName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.UserName)
-                            .Password = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.Password)
-                            .DataBaseName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.DataBaseName)
-                            .TableName = NASA.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.TableName)
+                            .Server = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.Server)
+                            .UserName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.UserName)
+                            .Password = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.Password)
+                            .DataBaseName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.DataBaseName)
+                            .TableName = LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption.Decrypt(.TableName)
                         End With
                     End If
                 Next

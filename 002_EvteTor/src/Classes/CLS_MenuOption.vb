@@ -21,6 +21,7 @@ Public Class CLS_MenuOption
 
     Public Overrides Sub PerformOption()
         Try
+            VerifySelectedProject(ParameterList)
             ' Keys are trimmed and upper-cased, so " gjm " selects "GJM".
             Select Case OptionKeys.Trim.ToUpper
                 Case "GJM"

@@ -1,14 +1,13 @@
 Option Compare Text
 
-Imports LORVAVEX.MINETRA.Satelites.Guardata.Core.EntityObjects
+Imports ZalmeRel.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
-Imports LORVAVEX.MINETRA.Satelites.Guardata.Core.BusinessLayer
 Imports LORVAVEX.PROCNASA.Controls
 Imports LORVAVEX.PROCNASA.BackgroundTask
 Imports ZalmeRel.BusinessLayer
-Imports LORVAVEX.MINETRA.Satelites.Guardata.Core.EntityObjects.Multiempresa
-Imports LORVAVEX.MINETRA.Satelites.Guardata.Core.BusinessLayer.Multiempresa
+Imports ZalmeRel.EntityObjects.Multiempresa
+Imports ZalmeRel.BusinessLayer.Multiempresa
 Imports DevExpress.XtraGrid.Views.Grid
 Imports LORVAVEX.MINETRA.CoreFoundation.ChkNet.DataAccessLayer
 Imports System.IO
@@ -741,14 +740,14 @@ Public Class xGDC450010
     ''' Builds the master record from a validated row without saving it. Returns Nothing when Row is
     ''' Nothing. Any conversion failure is rethrown with a "CreategMaestraObject:" prefix.
     ''' </summary>
-    Public Shared Function CreategMaestraObject(ByVal Row As DataRow, ByVal CompanyInfo As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo) As LORVAVEX.MINETRA.Satelites.Facturak.Entity.CLS_gMaestraInfo
+    Public Shared Function CreategMaestraObject(ByVal Row As DataRow, ByVal CompanyInfo As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo) As ZalmeRel.EntityObjects.CLS_gMaestraInfo
         Dim Año As Integer
         Try
             Dim Mes As String = ""
             Dim GeneralConfigInfo As CLS_GeneralConfigInfo
             Dim GeneralConfigDal As New LORVAVEX.MINETRA.Satelites.Facturak.Data.CLS_GeneralConfigDAL
             If Not Row Is Nothing Then
-                Dim gMaestraInfo As New LORVAVEX.MINETRA.Satelites.Facturak.Entity.CLS_gMaestraInfo
+                Dim gMaestraInfo As New ZalmeRel.EntityObjects.CLS_gMaestraInfo
                 Dim agrupacionesBAL As New CLS_AgrupacionesBAL
                 'Crea objeto guardata
                 With gMaestraInfo

@@ -6,9 +6,9 @@ Imports System.Xml.XPath
 Imports System.Text
 Imports ZalmeRel.EntityObjects
 Imports ZalmeRel.BusinessLayer
-Imports NASA.PROCNASA.BusinessLayer
-Imports NASA.CONSOFT.Satelites
-Imports NASA.PROCNASA.DataAccess
+Imports LORVAVEX.PROCNASA.BusinessLayer
+Imports LORVAVEX.MINETRA.Satelites
+Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace Forms
 Public Class xGDC460010
@@ -108,7 +108,7 @@ Public Class xGDC460010
                 Dim htPalabra As Hashtable = New Hashtable()
                 htPalabra.Add("@VTTGConfigVistas", dtconf)
 
-                SqlHelper.GetTableFromStoredProcedure("SP_UpdateConfigVistas", htPalabra, NASA.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString, 999999)
+                SqlHelper.GetTableFromStoredProcedure("SP_UpdateConfigVistas", htPalabra, LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString, 999999)
 
                 MessageBox.Show("Configuración guardada correctamente.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Me.Close()
@@ -137,15 +137,15 @@ Public Class xGDC460010
                     End If
                 Next
 
-                Dim CompaniaBAl As NASA.CONSOFT.CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_CompaniaBAL = New NASA.CONSOFT.CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_CompaniaBAL()
-                Dim CompaniaInfo As NASA.CONSOFT.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo = New NASA.CONSOFT.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo()
+                Dim CompaniaBAl As LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_CompaniaBAL = New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_CompaniaBAL()
+                Dim CompaniaInfo As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo = New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo()
 
                 CompaniaInfo = CompaniaBAl.GetCompaniaInfo()
 
                 ' Keeps receipts where the company RFC is either the issuer or the receiver.
                 ' Quotes are doubled so the RFC stays a literal. For example, A'B becomes 'A''B'.
                 Dim filtro As String = String.Format("(RFCEmisor ='{0}' or RFCReceptor='{0}') ", Replace(CompaniaInfo.Rfc, "'", "''"))
-                Dim connection As String = NASA.PROCNASA.DataAccess.SqlHelper.BuildSQLConnectionString(ServerTextEdit.Text, UserTextEdit.Text, PasswordTextEdit.Text, DataBaseComboBoxEdit.Text.Trim)
+                Dim connection As String = LORVAVEX.PROCNASA.DataAccess.SqlHelper.BuildSQLConnectionString(ServerTextEdit.Text, UserTextEdit.Text, PasswordTextEdit.Text, DataBaseComboBoxEdit.Text.Trim)
 
                 ' Database and view names are trimmed here and in the stored row.
                 Dim Totales As Integer = InterfazSqlBAL.GetTotalCFDI(TableNameComboBoxEdit.Text.Trim, filtro, connection)
@@ -163,7 +163,7 @@ Public Class xGDC460010
                         ' The new Id is the current maximum plus one. With Ids 1 and 3 present,
                         ' the new row gets 4. If the highest row is removed, its Id can be handed
                         ' out again.
-                        dr("Id") = dtconf.Select("Id=max(Id)").Item(0).Item(0) + 1
+                        dr("Id") = dtconf.Select("Id=max(Id)")(0).Item(0) + 1
                     End If
 
                     dr("Server") = ServerTextEdit.Text.Trim
@@ -331,7 +331,7 @@ Public Class xGDC460010
 
             ' Connects to master so the server and credentials can be checked before any database
             ' is chosen.
-            Dim SystemConn As String = NASA.PROCNASA.DataAccess.SqlHelper.BuildSQLConnectionString(ServerTextEdit.Text, UserTextEdit.Text, PasswordTextEdit.Text, "master")
+            Dim SystemConn As String = LORVAVEX.PROCNASA.DataAccess.SqlHelper.BuildSQLConnectionString(ServerTextEdit.Text, UserTextEdit.Text, PasswordTextEdit.Text, "master")
             Return SqlHelper.VerifyDatabaseConnection(SystemConn)
         Catch ex As Exception
             Throw New Exception(String.Format("CheckConnection: La respuesta del servidor fue la siguiente {0}", ex.Message))
@@ -397,15 +397,15 @@ Public Class xGDC460010
     ''' Builds a form instance only to reuse FillControls. The returned items carry decrypted
     ''' values.
     ''' </summary>
-    Public Shared Function LoadConfig() As List(Of Guardata.Core.EntityObjects.CLS_ExternalTable_InfoServerConfig)
+    Public Shared Function LoadConfig() As List(Of ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig)
         Try
 
-            Dim serverConfigs As List(Of Guardata.Core.EntityObjects.CLS_ExternalTable_InfoServerConfig) = New List(Of Guardata.Core.EntityObjects.CLS_ExternalTable_InfoServerConfig)()
+            Dim serverConfigs As List(Of ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig) = New List(Of ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig)()
 
             Dim servdormodelo As xGDC460010 = New xGDC460010()
 
             For Each row As DataRow In servdormodelo.FillControls.Rows
-                Dim item As Guardata.Core.EntityObjects.CLS_ExternalTable_InfoServerConfig = New Guardata.Core.EntityObjects.CLS_ExternalTable_InfoServerConfig()
+                Dim item As ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig = New ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig()
                 item.Id = row("Id")
                 item.Server = row("Server")
                 item.UserName = row("UserName")
@@ -426,10 +426,10 @@ Public Class xGDC460010
     ''' <summary>
     ''' Returns the fields of the first BindingFields entry, or Nothing when the file defines none.
     ''' </summary>
-    Public Shared Function LoadFieldsConfig() As List(Of Guardata.Core.EntityObjects.CLS_ExternalTable_InfoBindingFieldsField)
+    Public Shared Function LoadFieldsConfig() As List(Of ZalmeRel.EntityObjects.CLS_ExternalTable_InfoBindingFieldsField)
         Try
 
-            Dim config As Guardata.Core.EntityObjects.CLS_ExternalTable_Info = New Guardata.Core.EntityObjects.CLS_ExternalTable_Info()
+            Dim config As ZalmeRel.EntityObjects.CLS_ExternalTable_Info = New ZalmeRel.EntityObjects.CLS_ExternalTable_Info()
 
             config = config.LoadOrSaveFromFile(FileConfigName)
 
@@ -454,7 +454,7 @@ Public Class xGDC460010
 
             ' The table type and the stored procedure are made sure to exist here, before any Save
             ' can send dtconf to SP_UpdateConfigVistas.
-            InterfazSqlBAL.CreaVariableTipoTabla(NASA.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
+            InterfazSqlBAL.CreaVariableTipoTabla(LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
             ValidExistProcedures()
 
             For Each dr As DataRow In dtVistas.Rows
@@ -483,7 +483,7 @@ Public Class xGDC460010
 
                 Dim SystemConn As String = SqlHelper.BuildSQLConnectionString(ServerTextEdit.Text, UserTextEdit.Text, PasswordTextEdit.Text, "master")
 
-                Dim ibal As Guardata.Core.BusinessLayer.CLS_InterfazSql_BAL = New Guardata.Core.BusinessLayer.CLS_InterfazSql_BAL()
+                Dim ibal As ZalmeRel.BusinessLayer.CLS_InterfazSql_BAL = New ZalmeRel.BusinessLayer.CLS_InterfazSql_BAL()
 
                 ibal.ConnectionString = SystemConn
                 Dim dataBases As DataTable = ibal.GetDatabases
@@ -509,9 +509,9 @@ Public Class xGDC460010
     Private Sub GetTableName()
         Try
 
-            Dim Conn As String = NASA.PROCNASA.DataAccess.SqlHelper.BuildSQLConnectionString(ServerTextEdit.Text, UserTextEdit.Text, PasswordTextEdit.Text, DataBaseComboBoxEdit.EditValue)
+            Dim Conn As String = LORVAVEX.PROCNASA.DataAccess.SqlHelper.BuildSQLConnectionString(ServerTextEdit.Text, UserTextEdit.Text, PasswordTextEdit.Text, DataBaseComboBoxEdit.EditValue)
 
-            Dim ibal As Guardata.Core.BusinessLayer.CLS_InterfazSql_BAL = New Guardata.Core.BusinessLayer.CLS_InterfazSql_BAL()
+            Dim ibal As ZalmeRel.BusinessLayer.CLS_InterfazSql_BAL = New ZalmeRel.BusinessLayer.CLS_InterfazSql_BAL()
 
             ibal.ConnectionString = Conn
             Dim dtTables As DataTable = ibal.GetTablesName
@@ -573,7 +573,7 @@ Public Class xGDC460010
         Try
             If Not VerifyIfFuncionExist("SP_UpdateConfigVistas") Then
                 Dim sp As String = My.Resources.SP_UpdateConfigVistas
-                SqlHelper.ExecuteNonQuery(sp, NASA.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
+                SqlHelper.ExecuteNonQuery(sp, LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
             End If
 
         Catch ex As Exception
@@ -597,7 +597,7 @@ Public Class xGDC460010
             End With
 
             ' The query yields 1 or 0, which CBool turns into True or False.
-            Dim Existe As Boolean = CBool(SqlHelper.ExecuteScalar(query.ToString, NASA.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString))
+            Dim Existe As Boolean = CBool(SqlHelper.ExecuteScalar(query.ToString, LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString))
             Return Existe
 
         Catch ex As Exception

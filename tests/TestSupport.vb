@@ -1,0 +1,75 @@
+Imports System.Reflection
+Imports LORVAVEX.PROCNASA
+Imports LORVAVEX.PROCNASA.DataAccess
+
+''' <summary>The database stand-in of stubs/start-database.sh, as the tests reach it.</summary>
+Public Module Db
+    Public Function Cs(ByVal Database As String) As String
+        Return SqlHelper.BuildSQLConnectionString("localhost", "guardata", "guardata", Database)
+    End Function
+
+    Public Sub Exec(ByVal Database As String, ByVal Sql As String)
+        SqlHelper.ExecuteNonQuery(Sql, Cs(Database))
+    End Sub
+
+    Public Function Rows(ByVal Database As String, ByVal Sql As String) As DataRowCollection
+        Return SqlHelper.ExecuteDatatable(Sql, Cs(Database)).Rows
+    End Function
+
+    Public Function Scalar(ByVal Database As String, ByVal Sql As String) As Object
+        Return SqlHelper.ExecuteScalar(Sql, Cs(Database))
+    End Function
+
+    ''' <summary>An external table shaped like the sample comprobantes, plus an XML column; Rows are value lists for (UUID, RFCEmisor, RFCReceptor, FechaTimbrado, FechaAlta, ...).</summary>
+    Public Sub ExternalTable(ByVal Name As String, ByVal Columns As String, ParamArray ByVal Values As String())
+        Exec("externa", String.Format("drop table if exists {0} cascade; create table {0} (like comprobantes); alter table {0} add XML varchar(100);", Name))
+        For Each v In Values
+            Exec("externa", String.Format("insert into {0} ({1}) values ({2})", Name, Columns, v))
+        Next
+    End Sub
+
+    ''' <summary>Empties Guardata's tables in the project database and sets the company's RFC.</summary>
+    Public Sub ResetGuardata(Optional ByVal CompanyRfc As String = "EKU9003173C9")
+        Exec("guardata", "delete from gMaestra; delete from gComprobante; delete from gBitacora; delete from gAgrupaciones; delete from gCompCon; delete from gConfigMultiempresa; delete from eFact_CompanyInfo; drop table if exists GConfigVistas cascade")
+        If CompanyRfc IsNot Nothing Then Exec("guardata", String.Format("insert into eFact_CompanyInfo values ('{0}')", CompanyRfc))
+    End Sub
+End Module
+
+''' <summary>
+''' Drives the screens as a user does: message boxes are answered and what they said is kept in Messages;
+''' each form that opens is handed once to the test's script.
+''' </summary>
+Public Class UI
+    Public Shared ReadOnly Messages As New List(Of String)
+    Private Shared ReadOnly MessageBoxType As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MessageBox+MessageBoxForm")
+
+    Public Shared Sub Run(ByVal Action As Action, Optional ByVal OnForm As Action(Of Form) = Nothing, Optional ByVal Answer As DialogResult = DialogResult.OK)
+        Messages.Clear()
+        Dim seen As New HashSet(Of Form)
+        Dim boxes As New Timer With {.Interval = 30}, forms As New Timer With {.Interval = 60}
+        AddHandler boxes.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType() Is MessageBoxType).ToList()
+                                       If seen.Add(f) Then Messages.Add(CStr(MessageBoxType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                       f.DialogResult = Answer
+                                   Next
+                               End Sub
+        AddHandler forms.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType() IsNot MessageBoxType AndAlso x.Visible).ToList()
+                                       If OnForm IsNot Nothing AndAlso seen.Add(f) Then OnForm(f)
+                                   Next
+                               End Sub
+        boxes.Start() : forms.Start()
+        Try
+            Action()
+        Finally
+            boxes.Dispose() : forms.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Lets pending window messages run, so a form's Load and layout have happened.</summary>
+    Public Shared Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+End Class
