@@ -21,12 +21,12 @@ if ! "$PGBIN/pg_isready" -q -h localhost -p 5432; then
 fi
 
 psql_as() { psql -X -q -v ON_ERROR_STOP=1 -h /tmp -U "$1" -d "$2"; }
-exists() { [ "$(psql -X -tA -h /tmp -U postgres -d postgres -c "$1")" = 1 ]; }
+exists() { [ "$(psql -X -tA -h /tmp -U postgres -d "${2:-postgres}" -c "$1")" = 1 ]; }
 
 exists "select 1 from pg_roles where rolname = 'guardata'" ||
   psql_as postgres postgres <<< "create role guardata login createdb password 'guardata';"
 # SQL Server's datetime, for the project's schema scripts; new databases copy it from template1.
-exists "select 1 from pg_type where typname = 'datetime'" 2>/dev/null ||
+exists "select 1 from pg_type where typname = 'datetime'" template1 ||
   psql_as postgres template1 <<< "create domain datetime as timestamp(3);"
 
 for db in master guardata externa; do
