@@ -46,6 +46,7 @@ Public Class UI
     Public Shared Sub Run(ByVal Action As Action, Optional ByVal OnForm As Action(Of Form) = Nothing, Optional ByVal Answer As DialogResult = DialogResult.OK)
         Messages.Clear()
         Dim seen As New HashSet(Of Form)
+        Dim failure As Exception = Nothing
         Dim boxes As New Timer With {.Interval = 30}, forms As New Timer With {.Interval = 60}
         AddHandler boxes.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType() Is MessageBoxType).ToList()
@@ -55,7 +56,13 @@ Public Class UI
                                End Sub
         AddHandler forms.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType() IsNot MessageBoxType AndAlso x.Visible).ToList()
-                                       If OnForm IsNot Nothing AndAlso seen.Add(f) Then OnForm(f)
+                                       If OnForm Is Nothing OrElse Not seen.Add(f) Then Continue For
+                                       Try
+                                           OnForm(f)
+                                       Catch ex As Exception
+                                           failure = If(failure, ex)
+                                           f.Close()
+                                       End Try
                                    Next
                                End Sub
         boxes.Start() : forms.Start()
@@ -64,6 +71,12 @@ Public Class UI
         Finally
             boxes.Dispose() : forms.Dispose()
         End Try
+        If failure IsNot Nothing Then Throw New Exception(String.Join(" | ", Messages), failure)
+    End Sub
+
+    ''' <summary>Starts the program's menu option as the host does (EvteTor.exe CommandLine), in this process.</summary>
+    Public Shared Sub Start(ByVal CommandLine As String, Optional ByVal OnForm As Action(Of Form) = Nothing, Optional ByVal Answer As DialogResult = DialogResult.OK)
+        Run(Sub() Call New EvteTor.Classes.CLS_MenuOption(CommandLine).PerformOption(), OnForm, Answer)
     End Sub
 
     ''' <summary>Lets pending window messages run, so a form's Load and layout have happened.</summary>
