@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.PROCNASA.DataAccess
+Imports LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption
 
 ''' <summary>The database stand-in of stubs/start-database.sh, as the tests reach it.</summary>
 Public Module Db
@@ -20,13 +21,28 @@ Public Module Db
         Return SqlHelper.ExecuteScalar(Sql, Cs(Database))
     End Function
 
-    ''' <summary>An external table shaped like the sample comprobantes, plus an XML column; Rows are value lists for (UUID, RFCEmisor, RFCReceptor, FechaTimbrado, FechaAlta, ...).</summary>
+    ''' <summary>An external table of the database externa shaped like its sample comprobantes plus an XML column, with one row per value list of Columns.</summary>
     Public Sub ExternalTable(ByVal Name As String, ByVal Columns As String, ParamArray ByVal Values As String())
         Exec("externa", String.Format("drop table if exists {0} cascade; create table {0} (like comprobantes); alter table {0} add XML varchar(100);", Name))
         For Each v In Values
             Exec("externa", String.Format("insert into {0} ({1}) values ({2})", Name, Columns, v))
         Next
     End Sub
+
+    ''' <summary>The external views that GJL would save: the project's GConfigVistas with encrypted values.</summary>
+    Public Sub ConfigureViews(ParamArray ByVal Views As String())
+        Call New ZalmeRel.BusinessLayer.CLS_InterfazSql_BAL With {.ConnectionString = Cs("guardata")}.CeateTableConfigVista()
+        For i = 0 To Views.Length - 1
+            Exec("guardata", String.Format("insert into GConfigVistas values ('{0}', '{1}', '{2}', '{2}', '{3}', '{4}')", i + 1, Encrypt("localhost"), Encrypt("guardata"), Encrypt("externa"), Encrypt(Views(i))))
+        Next
+    End Sub
+
+    ''' <summary>The folder of the import's logs, emptied.</summary>
+    Public Function LogFolder() As String
+        Dim folder = Path.Combine(Directory.GetCurrentDirectory(), "GuardataTMP", "ImportacionBDaGuardata")
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Return folder
+    End Function
 
     ''' <summary>Empties Guardata's tables in the project database and sets the company's RFC.</summary>
     Public Sub ResetGuardata(Optional ByVal CompanyRfc As String = "EKU9003173C9")
