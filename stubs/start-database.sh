@@ -4,6 +4,7 @@
 #   master    empty, stands for SQL Server's own master database (Verificar conexión connects to it)
 #   guardata  the system database of project 1 in Projects.sys: the host program's tables below and
 #             Guardata's tables (001_ZalmeRel/src/Schema/Guardata.sql)
+#   pruebas   the same for project 2, which the tests use
 #   externa   an external system's database with sample comprobantes views
 # Safe to run again: a running server and existing databases are kept.
 set -euo pipefail
@@ -29,14 +30,14 @@ exists "select 1 from pg_roles where rolname = 'guardata'" ||
 exists "select 1 from pg_type where typname = 'datetime'" template1 ||
   psql_as postgres template1 <<< "create domain datetime as timestamp(3);"
 
-for db in master guardata externa; do
+for db in master guardata pruebas externa; do
   exists "select 1 from pg_database where datname = '$db'" && continue
   psql_as postgres postgres <<< "create database $db owner guardata;"
   case $db in
-  guardata)
+  guardata|pruebas)
     # The host program's tables that its stand-ins read: the books, the company book, the general
     # configuration of the invoicing satellite and the subsets.
-    psql_as guardata guardata <<'SQL'
+    psql_as guardata $db <<'SQL'
 create table Books (Id int not null primary key, Name varchar(100) not null);
 insert into Books values (1, 'eFact_CompanyInfo');
 create table eFact_CompanyInfo (Rfc varchar(13) not null);
@@ -45,7 +46,7 @@ create table GeneralConfig (TipoFecha varchar(50) not null);
 insert into GeneralConfig values ('Fecha de Timbrado');
 create table SubSets (Id int not null primary key, Name varchar(100) not null);
 SQL
-    psql_as guardata guardata < "$here/../001_ZalmeRel/src/Schema/Guardata.sql" ;;
+    psql_as guardata $db < "$here/../001_ZalmeRel/src/Schema/Guardata.sql" ;;
   externa)
     psql_as guardata externa <<'SQL'
 create table comprobantes (

@@ -9,7 +9,7 @@ Public Class GJLTests
 
     ''' <summary>Opens GJL through the program's start and hands the screen to Script.</summary>
     Friend Shared Sub OpenGJL(ByVal Script As Action(Of xGDC460010))
-        UI.Start("GJL [ProjectId=1]", Sub(f)
+        UI.Start("GJL [ProjectId=2]", Sub(f)
                                           Script(DirectCast(f, xGDC460010))
                                           f.Close()
                                       End Sub)
@@ -52,7 +52,7 @@ Public Class GJLTests
                 End Sub)
         Assert.Equal({"La conexión se establecio correctamente.", "Configuración guardada correctamente."}, UI.Messages)
 
-        Dim saved = Db.Rows("guardata", "select * from GConfigVistas order by Id")
+        Dim saved = Db.Rows("pruebas", "select * from GConfigVistas order by Id")
         Assert.Equal(2, saved.Count)
         Assert.DoesNotContain(saved(1).ItemArray.Skip(1), Function(v) {"localhost", "guardata", "externa", "vw_proveedores"}.Contains(v))
         Assert.Equal("vw_proveedores", CLS_Encryption.Decrypt(saved(1)("TableName")))
@@ -115,7 +115,7 @@ Public Class GJLTests
                     gjl.SaveBarButtonItem.PerformClick()
                 End Sub)
         Assert.Equal({"Debe seleccionar un registro.", "Configuración guardada correctamente."}, UI.Messages)
-        Assert.Equal("vw_proveedores", CLS_Encryption.Decrypt(Db.Rows("guardata", "select TableName from GConfigVistas").Cast(Of DataRow).Single()(0)))
+        Assert.Equal("vw_proveedores", CLS_Encryption.Decrypt(Db.Rows("pruebas", "select TableName from GConfigVistas").Cast(Of DataRow).Single()(0)))
     End Sub
 
     <Fact>

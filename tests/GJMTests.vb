@@ -12,12 +12,12 @@ Public Class GJMTests
     Public Sub New()
         Db.ResetGuardata()
         Db.ConfigureViews("t_gjm")
-        Db.Exec("guardata", "update GeneralConfig set TipoFecha = 'Fecha de Timbrado'")
+        Db.Exec("pruebas", "update GeneralConfig set TipoFecha = 'Fecha de Timbrado'")
     End Sub
 
     ''' <summary>Opens GJM through the program's start, picks the filter and the dates, and presses Importar.</summary>
     Private Shared Sub Import(ByVal Filter As Integer, ByVal Desde As Object, ByVal Hasta As Object)
-        UI.Start("GJM [ProjectId=1]", Sub(f)
+        UI.Start("GJM [ProjectId=2]", Sub(f)
                                           Dim gjm = DirectCast(f, xGDC450010)
                                           gjm.FltFhaComboBoxEdit.SelectedIndex = Filter
                                           gjm.FechaIniDateEdit.EditValue = Desde
@@ -31,7 +31,7 @@ Public Class GJMTests
         Return File.ReadAllLines(Directory.GetFiles(Folder, Pattern).Single()).Where(Function(l) l <> "").ToArray()
     End Function
 
-    Private Shared Function Masters(Optional ByVal Database As String = "guardata") As String
+    Private Shared Function Masters(Optional ByVal Database As String = "pruebas") As String
         Return String.Join(" ", Db.Rows(Database, "select m.UUID, m.Origen, m.TipoComprobante, m.Año, m.Mes, m.AgrupacionId, c.IdgMaestra = m.ID from gMaestra m join gComprobante c on c.UUID = m.UUID order by m.UUID").Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
     End Function
 
@@ -43,13 +43,13 @@ Public Class GJMTests
             Row("G3", "I", "Clientes", "EKU9003173C9", "XAXX010101000", #5/12/2024#, "null"),
             Row("G4", "I", "Clientes", "EKU9003173C9", "XAXX010101000", #6/1/2024#),
             Row("G5", "I", "Clientes", "AAA010101AAA", "XAXX010101000", #5/10/2024#))
-        Db.Exec("guardata", "update GeneralConfig set TipoFecha = 'Fecha de Facturación'")
+        Db.Exec("pruebas", "update GeneralConfig set TipoFecha = 'Fecha de Facturación'")
         Dim folder = Db.LogFolder()
         Import(0, #5/1/2024#, #5/31/2024#)
 
         Assert.Equal({"Proceso Finalizado."}, UI.Messages)
         Assert.Equal("G1|Clientes|ingreso|2024|Abril|0|True G2|Proveedores|egreso|2024|Abril|0|True", Masters())
-        Assert.Equal("Importado ok,Importado ok", String.Join(",", Db.Rows("guardata", "select b.Message from gBitacora b join gMaestra m on m.ID = b.IdgMaestra order by m.UUID").Cast(Of DataRow).Select(Function(r) r(0))))
+        Assert.Equal("Importado ok,Importado ok", String.Join(",", Db.Rows("pruebas", "select b.Message from gBitacora b join gMaestra m on m.ID = b.IdgMaestra order by m.UUID").Cast(Of DataRow).Select(Function(r) r(0))))
         Assert.Equal({"Inicia Importación de Vista t_gjm.", "|G1|1|1|Importado ok|", "|G2|1|1|Importado ok|", "|G3|2|1|El campo Valid: Moneda se encuentra vacio.|", "Termina Importación de Vista t_gjm."}, Log(folder, "Log_RFC_EKU9003173C9_*.txt"))
         Assert.Equal({"Proceso Finalizado."}, Log(folder, "Result_*.txt"))
     End Sub
@@ -61,8 +61,8 @@ Public Class GJMTests
         Dim folder = Db.LogFolder()
         Import(1, #5/10/2024#, #5/10/2024#)
         Assert.Contains("|G1|2|1|Ya existe el comprobante A-FG1|", Log(folder, "Log_RFC_*.txt"))
-        Assert.Equal(1, Db.Rows("guardata", "select * from gMaestra").Count)
-        Assert.Equal(1, Db.Rows("guardata", "select * from gComprobante").Count)
+        Assert.Equal(1, Db.Rows("pruebas", "select * from gMaestra").Count)
+        Assert.Equal(1, Db.Rows("pruebas", "select * from gComprobante").Count)
     End Sub
 
     <Fact>
@@ -74,7 +74,7 @@ Public Class GJMTests
             Row("R4", "N", "recibonomina", "EKU9003173C9", "XAXX010101000", #5/1/2024#),
             Row("R5", "T", "clientes", "EKU9003173C9", "XAXX010101000", #5/1/2024#),
             Row("R6", "Otro", "Clientes", "EKU9003173C9", "XAXX010101000", #5/1/2024#))
-        Db.Exec("guardata", "insert into gAgrupaciones values (7, 'Sin Clasificar', 'Recibos de Nómina', 'egreso'), (8, 'Sin Clasificar', 'Clientes', 'ingreso'), (9, 'Sin Clasificar', 'Clientes', 'pago'), (10, 'Nomina', 'Recibos de Nómina', 'nomina')")
+        Db.Exec("pruebas", "insert into gAgrupaciones values (7, 'Sin Clasificar', 'Recibos de Nómina', 'egreso'), (8, 'Sin Clasificar', 'Clientes', 'ingreso'), (9, 'Sin Clasificar', 'Clientes', 'pago'), (10, 'Nomina', 'Recibos de Nómina', 'nomina')")
         Import(0, #5/1/2024#, #5/1/2024#)
         Assert.Equal("R1|Clientes|pago|2024|Mayo|9|True R2|Proveedores|pago|2024|Mayo|0|True R3|Proveedores|egreso|2024|Mayo|0|True " &
                      "R4|Recibos de Nómina|nomina|2024|Mayo|7|True R5|Clientes|traslado|2024|Mayo|8|True R6|Clientes|otro|2024|Mayo|8|True", Masters())
@@ -87,19 +87,19 @@ Public Class GJMTests
             Db.Exec("t_estudio", File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../001_ZalmeRel/src/Schema/Guardata.sql")) & "; create table GeneralConfig (TipoFecha varchar(50))")
         End If
         Db.Exec("t_estudio", "delete from gMaestra; delete from gComprobante")
-        Db.Exec("guardata", String.Format("insert into gCompCon values ('XAXX010101000', '{0}')", Db.Cs("t_estudio")))
+        Db.Exec("pruebas", String.Format("insert into gCompCon values ('XAXX010101000', '{0}')", Db.Cs("t_estudio")))
         Db.ExternalTable("t_gjm", Columns,
             Row("S1", "I", "Clientes", "EKU9003173C9", "XAXX010101000", #5/1/2024#),
             Row("S2", "I", "Proveedores", "AAA010101AAA", "EKU9003173C9", #5/1/2024#))
         Import(0, #5/1/2024#, #5/1/2024#)
         Assert.Equal("S1|Clientes|ingreso|0||0|True", Masters("t_estudio"))
         Assert.Equal("S2|Proveedores|ingreso|2024|Mayo|0|True", Masters())
-        Assert.Equal(Db.Cs("guardata"), LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+        Assert.Equal(Db.Cs("pruebas"), LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
     End Sub
 
     <Fact>
     Public Sub Importar_RefusesMissingOrReversedDatesAndNoFilter_AndWithoutCompanyDataOffersTheBook()
-        UI.Start("GJM [ProjectId=1]", Sub(f)
+        UI.Start("GJM [ProjectId=2]", Sub(f)
                                           Dim gjm = DirectCast(f, xGDC450010)
                                           gjm.SearchBarButtonItem.PerformClick()
                                           gjm.FechaIniDateEdit.EditValue = #5/2/2024#
@@ -114,7 +114,7 @@ Public Class GJMTests
 
         Db.ResetGuardata(Nothing)
         Dim opened As New List(Of String)
-        UI.Start("GJM [ProjectId=1]", Sub(f)
+        UI.Start("GJM [ProjectId=2]", Sub(f)
                                           If TypeOf f Is xGDC450010 Then Return
                                           opened.Add(f.Text)
                                           f.Close()

@@ -9,7 +9,7 @@ Public Class MultiempresaTests
 
     <Fact>
     Public Sub GCM_AddsAndRemovesCompanies_AndSavesThem()
-        UI.Start("GCM [ProjectId=1]", Sub(f)
+        UI.Start("GCM [ProjectId=2]", Sub(f)
                                           Dim gcm = DirectCast(f, xGDC320210)
                                           For Each company In {"EKU9003173C9 1", "AAA010101AAA 2", " 3", "XAXX010101000 x", "XAXX010101000 4"}
                                               gcm.RFCTextEdit.Text = company.Split(" "c)(0)
@@ -25,7 +25,7 @@ Public Class MultiempresaTests
         Assert.Equal({"EKU9003173C9 1", "AAA010101AAA 2"}, New CLS_gConfigMultiempresa_BAL().GetAllEntityObject().Select(Function(c) c.RFC & " " & c.IdProject))
 
         Dim shown As String = Nothing
-        UI.Start("GCM [ProjectId=1]", Sub(f)
+        UI.Start("GCM [ProjectId=2]", Sub(f)
                                           shown = String.Join(",", DirectCast(f, xGDC320210).ConfigGridControl.Grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value))
                                           f.Close()
                                       End Sub)
@@ -34,7 +34,7 @@ Public Class MultiempresaTests
 
     <Fact>
     Public Sub GJM11_ImportsEachCompanysRowsOfFourDaysBack_WithNoPrompt_AndCloses()
-        Db.Exec("guardata", "insert into gConfigMultiempresa values ('EKU9003173C9', 1), ('AAA010101AAA', 1)")
+        Db.Exec("pruebas", "insert into gConfigMultiempresa values ('EKU9003173C9', 1), ('AAA010101AAA', 1)")
         Db.ConfigureViews("t_multi")
         Dim fourDaysBack = Date.Today.AddDays(-4)
         Db.ExternalTable("t_multi", GJMTests.Columns,
@@ -43,11 +43,11 @@ Public Class MultiempresaTests
             GJMTests.Row("M3", "I", "Clientes", "EKU9003173C9", "XAXX010101000", fourDaysBack.AddDays(1)),
             GJMTests.Row("M4", "I", "Clientes", "XBBB010101000", "XAXX010101000", fourDaysBack))
         Dim folder = Db.LogFolder()
-        UI.Start("GJM 1 1 [ProjectId=1]")
+        UI.Start("GJM 1 1 [ProjectId=2]")
 
         Assert.Empty(UI.Messages)
         Assert.Empty(Application.OpenForms)
-        Assert.Equal("M1,M2", String.Join(",", Db.Rows("guardata", "select UUID from gMaestra order by UUID").Cast(Of DataRow).Select(Function(r) r(0))))
+        Assert.Equal("M1,M2", String.Join(",", Db.Rows("pruebas", "select UUID from gMaestra order by UUID").Cast(Of DataRow).Select(Function(r) r(0))))
         Assert.Contains("|M1|1|1|Importado ok|", File.ReadAllLines(Directory.GetFiles(folder, "Log_RFC_EKU9003173C9_*").Single()))
         Assert.Contains("|M2|1|1|Importado ok|", File.ReadAllLines(Directory.GetFiles(folder, "Log_RFC_AAA010101AAA_*").Single()))
         Assert.Equal("Proceso Finalizado.", File.ReadAllText(Directory.GetFiles(folder, "Result_*").Single()).Trim())

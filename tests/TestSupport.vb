@@ -31,9 +31,9 @@ Public Module Db
 
     ''' <summary>The external views that GJL would save: the project's GConfigVistas with encrypted values.</summary>
     Public Sub ConfigureViews(ParamArray ByVal Views As String())
-        Call New ZalmeRel.BusinessLayer.CLS_InterfazSql_BAL With {.ConnectionString = Cs("guardata")}.CeateTableConfigVista()
+        Call New ZalmeRel.BusinessLayer.CLS_InterfazSql_BAL With {.ConnectionString = Cs("pruebas")}.CeateTableConfigVista()
         For i = 0 To Views.Length - 1
-            Exec("guardata", String.Format("insert into GConfigVistas values ('{0}', '{1}', '{2}', '{2}', '{3}', '{4}')", i + 1, Encrypt("localhost"), Encrypt("guardata"), Encrypt("externa"), Encrypt(Views(i))))
+            Exec("pruebas", String.Format("insert into GConfigVistas values ('{0}', '{1}', '{2}', '{2}', '{3}', '{4}')", i + 1, Encrypt("localhost"), Encrypt("guardata"), Encrypt("externa"), Encrypt(Views(i))))
         Next
     End Sub
 
@@ -46,8 +46,8 @@ Public Module Db
 
     ''' <summary>Empties Guardata's tables in the project database and sets the company's RFC.</summary>
     Public Sub ResetGuardata(Optional ByVal CompanyRfc As String = "EKU9003173C9")
-        Exec("guardata", "delete from gMaestra; delete from gComprobante; delete from gBitacora; delete from gAgrupaciones; delete from gCompCon; delete from gConfigMultiempresa; delete from eFact_CompanyInfo; drop table if exists GConfigVistas cascade")
-        If CompanyRfc IsNot Nothing Then Exec("guardata", String.Format("insert into eFact_CompanyInfo values ('{0}')", CompanyRfc))
+        Exec("pruebas", "delete from gMaestra; delete from gComprobante; delete from gBitacora; delete from gAgrupaciones; delete from gCompCon; delete from gConfigMultiempresa; delete from eFact_CompanyInfo; drop table if exists GConfigVistas cascade")
+        If CompanyRfc IsNot Nothing Then Exec("pruebas", String.Format("insert into eFact_CompanyInfo values ('{0}')", CompanyRfc))
     End Sub
 End Module
 

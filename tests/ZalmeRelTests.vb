@@ -148,11 +148,12 @@ Public Class InterfazSqlTests
         Assert.DoesNotContain("pg_class", tables)
         Assert.Contains("observaciones03", Bal.GetColumnsNameByExternalTable("t_cfdi").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ColumnName"))))
 
-        Db.Exec("externa", "drop table if exists GConfigVistas; drop type if exists VTTGConfigVistas")
+        Bal.ConnectionString = Db.Cs("pruebas")
+        Db.Exec("pruebas", "drop table if exists GConfigVistas; drop type if exists VTTGConfigVistas cascade")
         For i = 1 To 2
-            Bal.CreaVariableTipoTabla(Db.Cs("externa"))
+            Bal.CreaVariableTipoTabla(Db.Cs("pruebas"))
             Assert.Equal({"id", "server", "username", "password", "databasename", "tablename"}, Bal.CeateTableConfigVista().Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName.ToLower))
         Next
-        Assert.Equal(6, Db.Rows("externa", "select attname from pg_attribute where attrelid = 'vttgconfigvistas'::regclass and attnum > 0").Count)
+        Assert.Equal(6, Db.Rows("pruebas", "select attname from pg_attribute where attrelid = 'vttgconfigvistas'::regclass and attnum > 0").Count)
     End Sub
 End Class
