@@ -62,8 +62,9 @@ Namespace LORVAVEX.PROCNASA.DataAccess
         Private Shared Function OpenConnection(ByVal ConnectionString As String) As NpgsqlConnection
             If String.IsNullOrWhiteSpace(ConnectionString) Then Throw New InvalidOperationException("The ConnectionString property has not been initialized.")
             Dim sql As New DbConnectionStringBuilder() With {.ConnectionString = ConnectionString}
-            Dim server() As String = CStr(sql("Data Source")).Split(","c)
-            Dim pg As New NpgsqlConnectionStringBuilder() With {.Host = server(0).Trim, .Database = CStr(sql("Initial Catalog")), .Username = CStr(sql("User ID")), .Password = CStr(sql("Password")), .Timeout = 5}
+            Dim value = Function(key As String) If(sql.ContainsKey(key), CStr(sql(key)), "")
+            Dim server() As String = value("Data Source").Split(","c)
+            Dim pg As New NpgsqlConnectionStringBuilder() With {.Host = server(0).Trim, .Database = value("Initial Catalog"), .Username = value("User ID"), .Password = value("Password"), .Timeout = 5}
             If server.Length > 1 Then pg.Port = CInt(server(1))
             Dim connection As New NpgsqlConnection(pg.ConnectionString)
             connection.Open()
