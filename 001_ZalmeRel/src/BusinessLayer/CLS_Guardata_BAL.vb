@@ -18,7 +18,7 @@ Public Class CLS_gMaestraBAL
         End Try
     End Function
 
-    ''' <summary>Saves a new master and returns its ID.</summary>
+    ''' <summary>Saves a new master and returns its ID; the import passes no user and no observations.</summary>
     Public Function Save(ByVal Info As CLS_gMaestraInfo, ByVal Usuario As String, ByVal Observaciones As CLS_gMaestraObservaciones_Info) As Integer
         Try
             Return m_DAL.Save(Info)
