@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports LORVAVEX.PROCNASA.BusinessLayer.CLS_Encryption
 
@@ -93,12 +92,5 @@ Public Class UI
     ''' <summary>Starts the program's menu option as the host does (EvteTor.exe CommandLine), in this process.</summary>
     Public Shared Sub Start(ByVal CommandLine As String, Optional ByVal OnForm As Action(Of Form) = Nothing, Optional ByVal Answer As DialogResult = DialogResult.OK)
         Run(Sub() Call New EvteTor.Classes.CLS_MenuOption(CommandLine).PerformOption(), OnForm, Answer)
-    End Sub
-
-    ''' <summary>Lets pending window messages run, so a form's Load and layout have happened.</summary>
-    Public Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
     End Sub
 End Class
