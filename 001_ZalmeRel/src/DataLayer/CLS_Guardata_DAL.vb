@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Text
 Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports ZalmeRel.EntityObjects
@@ -34,9 +33,10 @@ Public MustInherit Class CLS_Guardata_DAL
         Dim ht As New Hashtable
         Dim props As PropertyInfo() = Info.GetType().GetProperties()
         Dim id As Integer = 0
-        If props.Any(Function(p) p.Name = "ID") Then
+        Dim idProperty As PropertyInfo = props.FirstOrDefault(Function(p) p.Name = "ID")
+        If idProperty IsNot Nothing Then
             id = CInt(SqlHelper.ExecuteScalar(String.Format("select coalesce(max(ID), 0) + 1 from {0}", TableName), ConnectionString))
-            Info.GetType().GetProperty("ID").SetValue(Info, id)
+            idProperty.SetValue(Info, id)
         End If
         For Each pi As PropertyInfo In props
             ht.Add("@" & pi.Name, pi.GetValue(Info))
