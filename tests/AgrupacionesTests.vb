@@ -43,6 +43,8 @@ Public Class AgrupacionesTests
         Dim raised As Integer = 0
         AddHandler Ctrl.FocuserRowChanged, Sub() raised += 1
         Assert.Equal({"Origen", "Tipo Comprobante", "Agrupacion", "Enero Total", "Febrero Total"}, Ctrl.PivotGridControl1.Grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+        Assert.Equal({1, 4}, Ctrl.AgrupacionIdList)
+        Assert.Equal(3, Ctrl.PivotGridControl1.Grid.CurrentCell.ColumnIndex)
         Ctrl.PivotGridControl1.Cells.FocusedCell = New Point(0, 0)
         Assert.Equal({1, 4}, Ctrl.AgrupacionIdList)
         Ctrl.PivotGridControl1.Cells.FocusedCell = New Point(0, 1)
@@ -85,12 +87,12 @@ Public Class AgrupacionesTests
     <Fact>
     Public Sub TheSummaryLayout_HidesMonthIvaSubtotalAndTheChart()
         Ctrl.IsResumenAnual = False
-        Ctrl.PivotGridControl1.RefreshData()
         Assert.False(Ctrl.MesPivotGridField.Visible)
         Assert.False(Ctrl.IvaPivotGridField.Visible)
         Assert.False(Ctrl.SubtotalPivotGridField.Visible)
         Assert.True(Ctrl.SplitContainerControl1.Panel2.IsDisposed)
         Assert.Equal({"Origen", "Tipo Comprobante", "Agrupacion", "Total"}, Ctrl.PivotGridControl1.Grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
-        Assert.Equal("$1,740.50", Ctrl.PivotGridControl1.Grid.Rows(0).Cells(3).FormattedValue)
+        Assert.Equal("$1,740.50", Cell(0, 0))
+        Assert.Equal("-$116.00 red", Cell(0, 1))
     End Sub
 End Class

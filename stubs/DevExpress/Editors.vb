@@ -269,10 +269,15 @@ Public Class DateEdit
 		Format = DateTimePickerFormat.Custom
 		m_HasDate = False
 		ShowDate()
+		' A day picked in the drop-down calendar is the editor's date, even the picker's own value (today
+		' when empty), which raises no ValueChanged. Mono keeps that calendar in a private field.
+		Dim calendar = TryCast(GetType(DateTimePicker).GetField("month_calendar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(Me), MonthCalendar)
+		If calendar IsNot Nothing Then AddHandler calendar.DateSelected, Sub() EditValue = Value
 	End Sub
 
 	Private Sub ShowDate()
 		CustomFormat = If(m_HasDate, Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, " ")
+		Invalidate()
 	End Sub
 
 	Public Property EditValue As Object

@@ -20,7 +20,20 @@ Public Class PivotGridField
 	Public Property Caption As String = ""
 	Public Property FieldName As String = ""
 	Public Property Name As String = ""
-	Public Property Visible As Boolean = True
+	Friend Pivot As PivotGridControl
+	Private m_Visible As Boolean = True
+
+	''' <summary>Hiding or showing a field lays out the pivot grid that it was shown in again.</summary>
+	Public Property Visible As Boolean
+		Get
+			Return m_Visible
+		End Get
+		Set(value As Boolean)
+			If value = m_Visible Then Return
+			m_Visible = value
+			Pivot?.RefreshData()
+		End Set
+	End Property
 	Public ReadOnly Property CellFormat As New FormatInfo
 End Class
 
@@ -258,10 +271,12 @@ Public Class PivotGridControl
 		Return Fields.Where(Function(f) f.Visible AndAlso f.Area = area AndAlso m_Table.Columns.Contains(f.FieldName)).OrderBy(Function(f) f.AreaIndex).ToList()
 	End Function
 
-	''' <summary>Sums the source again and redraws every cell (raising CustomCellDisplayText and CustomDrawCell).</summary>
+	''' <summary>Sums the source again and redraws every cell (raising CustomCellDisplayText and CustomDrawCell);
+	''' the first data cell is then the focused one (raising FocusedCellChanged).</summary>
 	Public Sub RefreshData()
 		m_Building = True
 		Try
+			Fields.ForEach(Sub(f) f.Pivot = Me)
 			Grid.Rows.Clear()
 			Grid.Columns.Clear()
 			Grid.MultiSelect = OptionsSelection.MultiSelect
@@ -329,28 +344,39 @@ Public Class PivotGridControl
 		Finally
 			m_Building = False
 		End Try
+		If m_RowKeys.Count > 0 AndAlso DataColumnCount > 0 Then SetFocus(Point.Empty, True)
 	End Sub
 
+	''' <summary>Focuses a data cell; the grid's current cell is the focused cell.</summary>
 	Friend Sub SetFocus(p As Point, always As Boolean)
 		If Not always AndAlso p = FocusCell Then Return
 		FocusCell = p
-		Dim gx = m_RowFields.Count + p.X
-		If p.X >= 0 AndAlso p.Y >= 0 AndAlso p.Y < Grid.RowCount AndAlso gx < Grid.ColumnCount Then
+		ShowFocus()
+		RaiseEvent FocusedCellChanged(Me, EventArgs.Empty)
+	End Sub
+
+	Private Sub ShowFocus()
+		Dim gx = m_RowFields.Count + FocusCell.X
+		If FocusCell.X >= 0 AndAlso FocusCell.Y >= 0 AndAlso FocusCell.Y < Grid.RowCount AndAlso gx < Grid.ColumnCount Then
 			m_Building = True
 			Try
-				Grid.CurrentCell = Grid(gx, p.Y)
+				Grid.CurrentCell = Grid(gx, FocusCell.Y)
 			Catch ex As Exception
 			Finally
 				m_Building = False
 			End Try
 		End If
-		RaiseEvent FocusedCellChanged(Me, EventArgs.Empty)
 	End Sub
 
+	''' <summary>A data cell made current is focused; a row-field cell gives the current cell back to the focused one.</summary>
 	Private Sub GridCellChanged(sender As Object, e As EventArgs)
 		If m_Building OrElse Grid.CurrentCell Is Nothing Then Return
 		Dim x = Grid.CurrentCell.ColumnIndex - m_RowFields.Count
-		If x >= 0 Then SetFocus(New Point(x, Grid.CurrentCell.RowIndex), False)
+		If x >= 0 Then
+			SetFocus(New Point(x, Grid.CurrentCell.RowIndex), False)
+		ElseIf IsHandleCreated Then
+			BeginInvoke(New MethodInvoker(AddressOf ShowFocus))
+		End If
 	End Sub
 
 	Public Sub ExpandAll() : End Sub
