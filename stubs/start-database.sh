@@ -18,6 +18,8 @@ if ! "$PGBIN/pg_isready" -q -h localhost -p 5432; then
     mkdir -p "$PGDATA"; [ "$(id -u)" = 0 ] && chown postgres "$PGDATA"
     as_pg "$PGBIN/initdb" -D "$PGDATA" -U postgres --auth-local=trust --auth-host=scram-sha-256 >/dev/null
   fi
+  # Lock files left by a server that was killed (its PID may belong to another process by now).
+  pgrep -x postgres >/dev/null || rm -f "$PGDATA/postmaster.pid" /tmp/.s.PGSQL.5432.lock
   as_pg "$PGBIN/pg_ctl" -D "$PGDATA" -l "$PGDATA/server.log" -w -o "-p 5432 -k /tmp -c listen_addresses=localhost" start >/dev/null
 fi
 
