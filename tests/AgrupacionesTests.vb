@@ -86,7 +86,7 @@ Public Class AgrupacionesTests
 
     <Fact>
     Public Sub TheSummaryLayout_HidesMonthIvaSubtotalAndTheChart()
-        Ctrl.IsResumenAnual = False
+        Ctrl.IsResumenAnual = True
         Assert.False(Ctrl.MesPivotGridField.Visible)
         Assert.False(Ctrl.IvaPivotGridField.Visible)
         Assert.False(Ctrl.SubtotalPivotGridField.Visible)

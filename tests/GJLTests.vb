@@ -100,6 +100,21 @@ Public Class GJLTests
     End Sub
 
     <Fact>
+    Public Sub Guardar_WhenTheProcedureFails_KeepsTheViewsPlainForTheRetry()
+        OpenGJL(Sub(gjl)
+                    Capture(gjl, "localhost", "guardata", "guardata", "externa", "vw_clientes")
+                    gjl.OkSimpleButton.PerformClick()
+                    Db.Exec("pruebas", "alter procedure SP_UpdateConfigVistas rename to SP_Apagado")
+                    gjl.SaveBarButtonItem.PerformClick()
+                    Db.Exec("pruebas", "alter procedure SP_Apagado rename to SP_UpdateConfigVistas")
+                    Assert.Equal("localhost", Cells(gjl, "server"))
+                    gjl.SaveBarButtonItem.PerformClick()
+                End Sub)
+        Assert.Equal({"SaveBarButtonItem_ItemClick: Could not find stored procedure 'SP_UpdateConfigVistas'.", "Configuración guardada correctamente."}, UI.Messages)
+        Assert.Equal("vw_clientes", CLS_Encryption.Decrypt(Db.Rows("pruebas", "select TableName from GConfigVistas").Cast(Of DataRow).Single()(0)))
+    End Sub
+
+    <Fact>
     Public Sub RemovingSelectedRows_DropsThemFromTheSavedViews()
         OpenGJL(Sub(gjl)
                     For Each view In {"vw_clientes", "vw_proveedores", "comprobantes"}

@@ -57,7 +57,9 @@ Public Class GJMTests
     <Fact>
     Public Sub ARowAlreadyImported_IsReportedAndNotWrittenAgain()
         Db.ExternalTable("t_gjm", Columns, Row("G1", "I", "Clientes", "EKU9003173C9", "XAXX010101000", #5/10/2024#))
+        Db.Exec("pruebas", "insert into gMaestra (ID, UUID) values (5, 'G1')")
         Import(1, #5/10/2024#, #5/10/2024#)
+        Assert.Equal(5, Db.Scalar("pruebas", "select IdgMaestra from gComprobante"))
         Dim folder = Db.LogFolder()
         Import(1, #5/10/2024#, #5/10/2024#)
         Assert.Contains("|G1|2|1|Ya existe el comprobante A-FG1|", Log(folder, "Log_RFC_*.txt"))
@@ -87,8 +89,9 @@ Public Class GJMTests
             Db.Exec("t_estudio", File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../001_ZalmeRel/src/Schema/Guardata.sql")) & "; create table GeneralConfig (TipoFecha varchar(50))")
         End If
         Db.Exec("t_estudio", "delete from gMaestra; delete from gComprobante")
-        Db.Exec("pruebas", String.Format("insert into gCompCon values ('XAXX010101000', '{0}')", Db.Cs("t_estudio")))
+        Db.Exec("pruebas", String.Format("insert into gCompCon values ('XAXX010101000', '{0}'), ('BBB010101BBB', '{1}')", Db.Cs("t_estudio"), Db.Cs("master")))
         Db.ExternalTable("t_gjm", Columns,
+            Row("S0", "I", "Clientes", "EKU9003173C9", "BBB010101BBB", #5/1/2024#),
             Row("S1", "I", "Clientes", "EKU9003173C9", "XAXX010101000", #5/1/2024#),
             Row("S2", "I", "Proveedores", "AAA010101AAA", "EKU9003173C9", #5/1/2024#))
         Import(0, #5/1/2024#, #5/1/2024#)
@@ -111,6 +114,9 @@ Public Class GJMTests
                                           f.Close()
                                       End Sub)
         Assert.Equal({"seleccione una fecha inicial.", "seleccione una fecha final.", "La fecha inicial no debe ser mayor que la fecha final.", "seleccione un criterio de busqueda ([FechaEmision], [FechaAlta])."}, UI.Messages)
+        UI.Start("GJM 1 [ProjectId=2]")
+        Assert.Empty(UI.Messages)
+        Assert.Empty(Application.OpenForms)
 
         Db.ResetGuardata(Nothing)
         Dim opened As New List(Of String)
@@ -121,6 +127,29 @@ Public Class GJMTests
                                       End Sub, DialogResult.Yes)
         Assert.Equal({String.Format("Configure los datos de la compañia antes de continuar.{0}¿Abrir configuración?", vbNewLine)}, UI.Messages)
         Assert.Equal({"Book 1"}, opened)
+    End Sub
+
+    <Fact>
+    Public Sub Importar_PressedAgainWhileImporting_StartsNoSecondRun()
+        Db.ExternalTable("t_gjm", Columns, Row("G1", "I", "Clientes", "EKU9003173C9", "XAXX010101000", #5/10/2024#))
+        Dim folder = Db.LogFolder()
+        UI.Start("GJM [ProjectId=2]", Sub(f)
+                                          Dim gjm = DirectCast(f, xGDC450010)
+                                          gjm.FltFhaComboBoxEdit.SelectedIndex = 0
+                                          gjm.FechaIniDateEdit.EditValue = #5/10/2024#
+                                          gjm.FechaFinDateEdit.EditValue = #5/10/2024#
+                                          Using again As New Timer With {.Interval = 1}
+                                              AddHandler again.Tick, Sub()
+                                                                         again.Stop()
+                                                                         gjm.SearchBarButtonItem.PerformClick()
+                                                                     End Sub
+                                              again.Start()
+                                              gjm.SearchBarButtonItem.PerformClick()
+                                          End Using
+                                          f.Close()
+                                      End Sub)
+        Assert.Equal({"Proceso Finalizado."}, UI.Messages)
+        Assert.Single(Directory.GetFiles(folder, "Result_*"))
     End Sub
 
     <Fact>

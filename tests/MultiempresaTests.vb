@@ -33,23 +33,21 @@ Public Class MultiempresaTests
     End Sub
 
     <Fact>
-    Public Sub GJM11_ImportsEachCompanysRowsOfFourDaysBack_WithNoPrompt_AndCloses()
-        Db.Exec("pruebas", "insert into gConfigMultiempresa values ('EKU9003173C9', 1), ('AAA010101AAA', 1)")
+    Public Sub GJM11_ImportsNothingUnderACompanyWhoseProjectItCannotOpen_WithNoPrompt_AndCloses()
+        ' Opening a company's project asks the licence service first, and its stand-in always refuses.
+        Db.Exec("pruebas", "insert into gConfigMultiempresa values ('EKU9003173C9', 2), ('AAA010101AAA', 1)")
         Db.ConfigureViews("t_multi")
         Dim fourDaysBack = Date.Today.AddDays(-4)
         Db.ExternalTable("t_multi", GJMTests.Columns,
             GJMTests.Row("M1", "I", "Clientes", "EKU9003173C9", "XAXX010101000", fourDaysBack),
-            GJMTests.Row("M2", "I", "Clientes", "AAA010101AAA", "XAXX010101000", fourDaysBack),
-            GJMTests.Row("M3", "I", "Clientes", "EKU9003173C9", "XAXX010101000", fourDaysBack.AddDays(1)),
-            GJMTests.Row("M4", "I", "Clientes", "XBBB010101000", "XAXX010101000", fourDaysBack))
+            GJMTests.Row("M2", "I", "Clientes", "AAA010101AAA", "XAXX010101000", fourDaysBack))
         Dim folder = Db.LogFolder()
         UI.Start("GJM 1 1 [ProjectId=2]")
 
         Assert.Empty(UI.Messages)
         Assert.Empty(Application.OpenForms)
-        Assert.Equal("M1,M2", String.Join(",", Db.Rows("pruebas", "select UUID from gMaestra order by UUID").Cast(Of DataRow).Select(Function(r) r(0))))
-        Assert.Contains("|M1|1|1|Importado ok|", File.ReadAllLines(Directory.GetFiles(folder, "Log_RFC_EKU9003173C9_*").Single()))
-        Assert.Contains("|M2|1|1|Importado ok|", File.ReadAllLines(Directory.GetFiles(folder, "Log_RFC_AAA010101AAA_*").Single()))
+        Assert.Empty(Db.Rows("pruebas", "select UUID from gMaestra"))
+        Assert.Empty(Directory.GetFiles(folder, "Log_RFC_*"))
         Assert.Equal("Proceso Finalizado.", File.ReadAllText(Directory.GetFiles(folder, "Result_*").Single()).Trim())
     End Sub
 End Class

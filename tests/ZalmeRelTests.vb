@@ -21,6 +21,9 @@ Public Class ExternalTableInfoTests
         Next
         Assert.Contains("uuid", text)
         Assert.Equal("pwd-gama", info.ServerConfig(0).Password)
+        Dim failure As Exception = Nothing
+        Assert.False(info.SaveToFile(Path.Combine(file & ".none", "x.xml"), failure))
+        Assert.Equal("pwd-gama", info.ServerConfig(0).Password)
 
         Dim loaded = CLS_ExternalTable_Info.LoadFromFile(file)
         Dim server = loaded.ServerConfig.Single()
@@ -81,6 +84,7 @@ Public Class InterfazSqlTests
         Assert.Equal(2, Bal.GetTotalCFDI("t_cfdi", "RFCEmisor = 'EKU9003173C9'"))
         Assert.Equal("U2,U3", Uuids(Bal.GetCFDIByRange("t_cfdi", 1, 2, "", "UUID")))
         Assert.Equal("U3,U4", Uuids(Bal.GetXMLCFDIByRange("t_cfdi", 1, 5, "UUID, XML", "UUID <> ''", "UUID")))
+        Assert.Equal("U1,U3,U4", Uuids(Bal.GetXMLCFDIByRange("t_cfdi", 0, 5, "UUID, XML", "", "UUID")))
 
         Dim both = CLS_InterfazSql_BAL.GetFilterByDateRange("FechaTimbrado", #3/5/2024#, #3/9/2024#)
         Assert.Equal("dateadd(DD,datediff(DD,0,cast(FechaTimbrado as date)),0) >= '2024-03-05' and dateadd(DD,datediff(DD,0,cast(FechaTimbrado as date)),0) <= '2024-03-09'", both)

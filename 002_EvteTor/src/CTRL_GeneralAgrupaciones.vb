@@ -18,7 +18,7 @@ Public Class CTRL_GeneralAgrupaciones
         End Get
         Set(ByVal value As Boolean)
             m_IsResumenanual = value
-            If value = True = False Then
+            If value = True Then
                 HideResumenAnual()
             End If
         End Set

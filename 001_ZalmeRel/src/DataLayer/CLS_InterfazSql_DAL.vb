@@ -258,7 +258,7 @@ Public Class CLS_InterfazSql_DAL
                 Filter = String.Format(" WHERE {0}", Filter)
             End If
 
-            Return DataAccess.SqlHelper.ExecuteDatatable(String.Format("select  {5} from {0} {1} and [XML] is not null ORDER BY {2} OFFSET {3} ROWS FETCH NEXT {4} ROWS ONLY ", TableName, Filter, ColumnOrder, Offset, Top, Columns), _ConnectionString)
+            Return DataAccess.SqlHelper.ExecuteDatatable(String.Format("select  {5} from {0} {1} {6} [XML] is not null ORDER BY {2} OFFSET {3} ROWS FETCH NEXT {4} ROWS ONLY ", TableName, Filter, ColumnOrder, Offset, Top, Columns, If(String.IsNullOrEmpty(Filter), "WHERE", "and")), _ConnectionString)
 
         Catch ex As Exception
             Throw New Exception(String.Format("GetCFDIByRange: {0}", ex.Message))
@@ -274,7 +274,7 @@ Public Class CLS_InterfazSql_DAL
                 strSQL.AppendFormat("UPDATE {0} SET {4} = '{1}' WHERE {2} IN({3})", TableName, sqlEscape(ValueUpdate), ColumnKey, List, ColumnUpdate)
 
                 CLS_FileAccess.WriteTextFile(String.Format("{0}.txt", DateTime.Now.ToString("yyyyMMddhhmmss")), strSQL.ToString())
-                Return DataAccess.SqlHelper.ExecuteScalar(strSQL.ToString(), _ConnectionString)
+                Return DataAccess.SqlHelper.ExecuteNonQuery(strSQL.ToString(), _ConnectionString)
             End If
 
             Return 0

@@ -148,7 +148,7 @@ Public Class CLS_ExternalTable_Info
 
     ''' <summary>
     ''' The five connection values are encrypted in place, written out, then decrypted again, so the
-    ''' caller's object holds plain values before and after a successful save.
+    ''' caller's object holds plain values before and after a save, whether or not the write succeeds.
     ''' </summary>
     Public Overridable Sub SaveToFile(fileName As String, encoding As Encoding)
         Dim writer As StreamWriter = Nothing
@@ -169,6 +169,7 @@ Public Class CLS_ExternalTable_Info
                 Next
             End If
 
+            Try
             ' Serialized after encryption so the file contains only the encrypted values.
             Dim xml As String = Serialize(encoding)
             ' False means an existing file is overwritten, not appended to.
@@ -176,7 +177,7 @@ Public Class CLS_ExternalTable_Info
             writer.WriteLine(xml)
             writer.Close()
 
-
+            Finally
             ' Restores the plain values so the instance stays usable after saving. Decrypt must
             ' exactly reverse Encrypt, or each save would corrupt the in-memory settings.
             If Me.ServerConfig IsNot Nothing Then
@@ -192,6 +193,7 @@ Public Class CLS_ExternalTable_Info
                     End If
                 Next
             End If
+            End Try
 
         Finally
             If writer IsNot Nothing Then

@@ -117,8 +117,8 @@ Public Class CLS_MenuOption
             Me.SendMessage("[ERROR]:" & ex.Message)
         Finally
             ' Exit runs in Finally, so the process always ends here, whether the message was sent
-            ' or the connection failed, and no caller code after PerformOption runs.
-            Environment.Exit(0)
+            ' or the connection failed (exit code 1), and no caller code after PerformOption runs.
+            Environment.Exit(If(namedPipeClientStream IsNot Nothing AndAlso namedPipeClientStream.IsConnected, 0, 1))
         End Try
     End Sub
 

@@ -88,9 +88,8 @@ Public Class xGDC450010
 #Region " Control Events "
 
     ''' <summary>
-    ''' Loads CompanyInfo, which later master records use to decide payment direction. Without it,
-    ''' an interactive user is offered the company settings book and the form closes. In automatic
-    ''' mode that check is skipped and the import starts at once.
+    ''' Loads CompanyInfo. Without it, an interactive user is offered the company settings book and
+    ''' the form closes. In automatic mode that check is skipped and the import starts at once.
     ''' </summary>
     Private Sub xGDC450010_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         FormNameBarStaticItem.Caption = Me.Name
@@ -128,8 +127,9 @@ Public Class xGDC450010
             End If
 
         Catch ex As Exception
-            ' Errors are only shown. Loading continues and the automatic import still starts.
-            MessageBox.Show(String.Format("xGDC450010_Load: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ' Errors are only shown, and not in automatic mode. Loading continues and the automatic
+            ' import still starts.
+            If Not IsAutomatic Then MessageBox.Show(String.Format("xGDC450010_Load: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
 
         If IsAutomatic Then
@@ -154,6 +154,8 @@ Public Class xGDC450010
         Dim ConfigLoadFrom As List(Of CLS_ExternalTable_InfoServerConfig)
 
         Try
+                ' Pressed again while this run pumps messages, the button must not start a nested run.
+                SearchBarButtonItem.Enabled = False
                 ConfigExternal = New CLS_ExternalTable_Info
                 ' One GUID per run names every log file written by this run.
                 GuidProceso = Guid.NewGuid.ToString
@@ -175,8 +177,9 @@ Public Class xGDC450010
                 For Each configuracion As CLS_gConfigMultiempresa_Info In gConfigMultiempresa
 
                     ' Must precede LoadConfig, because switching the project changes the global
-                    ' connection strings LoadConfig reads.
-                    Me.ChangeConfig99Connection(configuracion.IdProject)
+                    ' connection strings LoadConfig reads. A company whose project cannot be opened
+                    ' is skipped.
+                    If Not Me.ChangeConfig99Connection(configuracion.IdProject) Then Continue For
                     ConfigLoadFrom = xGDC460010.LoadConfig
 
                     For Each config In ConfigLoadFrom
@@ -202,16 +205,16 @@ Public Class xGDC450010
                 Dim Rslt As Integer = FltFhaComboBoxEdit.SelectedIndex
 
                 If String.IsNullOrWhiteSpace(FechaIni) Then
-                    MessageBox.Show("seleccione una fecha inicial.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If Not IsAutomatic Then MessageBox.Show("seleccione una fecha inicial.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 ElseIf String.IsNullOrWhiteSpace(FechaFin) Then
-                    MessageBox.Show("seleccione una fecha final.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If Not IsAutomatic Then MessageBox.Show("seleccione una fecha final.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 ElseIf FechaIniDateEdit.DateTime > FechaFinDateEdit.DateTime Then
-                    MessageBox.Show("La fecha inicial no debe ser mayor que la fecha final.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If Not IsAutomatic Then MessageBox.Show("La fecha inicial no debe ser mayor que la fecha final.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 ElseIf Rslt < 0 Then
-                    MessageBox.Show(String.Format("seleccione un criterio de busqueda ([{0}], [{1}]).", FEmision, FAlta), "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If Not IsAutomatic Then MessageBox.Show(String.Format("seleccione un criterio de busqueda ([{0}], [{1}]).", FEmision, FAlta), "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 Else
                 ' Indexes follow the designer's item order, "Fecha Emisión" then "Fecha Alta".
@@ -236,8 +239,8 @@ Public Class xGDC450010
                 CreateLogTXT(String.Format("Termina Importación de Vista {0}.{1}", config.TableName, vbLf), CurrentCompanyInfo.Rfc, GuidProceso)
                 Next
 
-                ' Only the single-company branch shows this message.
-                MessageBox.Show("Proceso Finalizado.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                ' Only the single-company branch shows this message, and not in automatic mode.
+                If Not IsAutomatic Then MessageBox.Show("Proceso Finalizado.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
             ' Se deja un mensaje en el log
@@ -247,8 +250,9 @@ Public Class xGDC450010
             CreateLogTXT("Proceso Finalizado Con Errores.", "", GuidProceso)
             ' Any exception ends the remaining views and companies. The summary file records the
             ' failed end.
-            MessageBox.Show(String.Format("SearchBarButtonItem_ItemClick: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If Not IsAutomatic Then MessageBox.Show(String.Format("SearchBarButtonItem_ItemClick: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Finally
+            SearchBarButtonItem.Enabled = True
             ' In automatic mode the form closes after every run, successful or not.
             If IsAutomatic Then
                 Me.Close()
@@ -564,6 +568,7 @@ Public Class xGDC450010
             Throw New Exception(String.Format("ImportComprobante: {0}", ex.Message))
         End Try
 
+        Try
         ' Si el Comprobante No es Para una Empresa de Estudio
         If ConStrEmis = "" AndAlso ConStrRecep = "" Then
             ' Neither RFC belongs to a configured company, so the row goes once into the current
@@ -589,8 +594,10 @@ Public Class xGDC450010
             Import(Row, BitacoraInfo, RFC)
         End If
 
+        Finally
         ' Regresamos la Conexión a su Valor por Defecto o Inicial
         LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString = DefaultConStr
+        End Try
     End Sub
 
     ''' <summary>
@@ -622,7 +629,7 @@ Public Class xGDC450010
             ' If Master is Null or
             If Master Is Nothing Then
                 ' Create a new Master
-                Master = CreategMaestraObject(Row, CompanyInfo)
+                Master = CreategMaestraObject(Row, New DefaultBooks.CLS_CompaniaInfo With {.Rfc = RFC})
             Else
                 ' Resolver identificador de registro existente
                 IdgMaestra = Master.ID
@@ -658,7 +665,7 @@ Public Class xGDC450010
                         .FechaTimbrado = Row("FechaTimbrado")
                         .Folio = Row("Folio")
                         .FormaDePago = Row("FormaDePago")
-                        .IdgMaestra = IIf(IdgMaestra > 0, IdgMaestra, gMaestraBAL.Save(Master, "", Nothing))
+                        .IdgMaestra = If(IdgMaestra > 0, IdgMaestra, gMaestraBAL.Save(Master, "", Nothing))
                         .NoCertificadoSAT = ""
                         .ReceptorCalle = ""
                         .ReceptorCodigoPostal = ""
@@ -892,8 +899,8 @@ Public Class xGDC450010
     'Valida el orgen del documento y segun la comparacion hace la conversion 
     Public Shared Function ValidarOrigen(Origen As String, RfcEmpresa As String, RfcEmisor As String, RfcReceptor As String) As String
         ' Payments are filed by direction: the company RFC as emitter gives "Clientes", as
-        ' receiver "Proveedores". RfcEmpresa is the form's CompanyInfo RFC, not the RFC of the
-        ' current multi-company pass. String.Equals compares ordinally and case-sensitively, so
+        ' receiver "Proveedores". RfcEmpresa is the RFC of the run's company, in a multi-company
+        ' run that of the current pass. String.Equals compares ordinally and case-sensitively, so
         ' Option Compare Text does not apply. With no match the origin stays "Pagos".
         If Origen.ToUpper.Equals("PAGOS") Then
             If RfcEmpresa.Equals(RfcEmisor) Then

@@ -94,10 +94,11 @@ Public Class xGDC460010
                 bEnableEvents = False
                 SetProgramMessage("Guardando configuración...")
 
-                ' Encryption overwrites the values in dtconf itself. The whole table then goes to
-                ' the stored procedure as the single @VTTGConfigVistas parameter, and the form
-                ' closes on success.
-                For Each dr As DataRow In dtconf.Rows
+                ' A copy of dtconf is encrypted, so the grid keeps plain values when the call fails.
+                ' The whole copy then goes to the stored procedure as the single @VTTGConfigVistas
+                ' parameter, and the form closes on success.
+                Dim dtEncrypted As DataTable = dtconf.Copy()
+                For Each dr As DataRow In dtEncrypted.Rows
                     dr("Server") = CLS_Encryption.Encrypt(dr("Server"))
                     dr("UserName") = CLS_Encryption.Encrypt(dr("UserName"))
                     dr("Password") = CLS_Encryption.Encrypt(dr("Password"))
@@ -106,7 +107,7 @@ Public Class xGDC460010
                 Next
 
                 Dim htPalabra As Hashtable = New Hashtable()
-                htPalabra.Add("@VTTGConfigVistas", dtconf)
+                htPalabra.Add("@VTTGConfigVistas", dtEncrypted)
 
                 SqlHelper.GetTableFromStoredProcedure("SP_UpdateConfigVistas", htPalabra, LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString, 999999)
 
@@ -402,7 +403,7 @@ Public Class xGDC460010
 
             Dim serverConfigs As List(Of ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig) = New List(Of ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig)()
 
-            Dim servdormodelo As xGDC460010 = New xGDC460010()
+            Using servdormodelo As xGDC460010 = New xGDC460010()
 
             For Each row As DataRow In servdormodelo.FillControls.Rows
                 Dim item As ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig = New ZalmeRel.EntityObjects.CLS_ExternalTable_InfoServerConfig()
@@ -414,6 +415,7 @@ Public Class xGDC460010
                 item.TableName = row("TableName")
                 serverConfigs.Add(item)
             Next
+            End Using
 
             Return serverConfigs
 
