@@ -15,14 +15,14 @@ Public Class GJMTests
         Db.Exec("pruebas", "update GeneralConfig set TipoFecha = 'Fecha de Timbrado'")
     End Sub
 
-    ''' <summary>Opens GJM through the program's start, picks the filter and the dates, and presses Importar.</summary>
-    Private Shared Sub Import(ByVal Filter As Integer, ByVal Desde As Object, ByVal Hasta As Object)
+    ''' <summary>Opens GJM through the program's start, picks the filter and the dates, and presses Importar (or does Press instead).</summary>
+    Private Shared Sub Import(ByVal Filter As Integer, ByVal Desde As Object, ByVal Hasta As Object, Optional ByVal Press As Action(Of xGDC450010) = Nothing)
         UI.Start("GJM [ProjectId=2]", Sub(f)
                                           Dim gjm = DirectCast(f, xGDC450010)
                                           gjm.FltFhaComboBoxEdit.SelectedIndex = Filter
                                           gjm.FechaIniDateEdit.EditValue = Desde
                                           gjm.FechaFinDateEdit.EditValue = Hasta
-                                          gjm.SearchBarButtonItem.PerformClick()
+                                          If Press Is Nothing Then gjm.SearchBarButtonItem.PerformClick() Else Press(gjm)
                                           f.Close()
                                       End Sub)
     End Sub
@@ -133,21 +133,16 @@ Public Class GJMTests
     Public Sub Importar_PressedAgainWhileImporting_StartsNoSecondRun()
         Db.ExternalTable("t_gjm", Columns, Row("G1", "I", "Clientes", "EKU9003173C9", "XAXX010101000", #5/10/2024#))
         Dim folder = Db.LogFolder()
-        UI.Start("GJM [ProjectId=2]", Sub(f)
-                                          Dim gjm = DirectCast(f, xGDC450010)
-                                          gjm.FltFhaComboBoxEdit.SelectedIndex = 0
-                                          gjm.FechaIniDateEdit.EditValue = #5/10/2024#
-                                          gjm.FechaFinDateEdit.EditValue = #5/10/2024#
-                                          Using again As New Timer With {.Interval = 1}
-                                              AddHandler again.Tick, Sub()
-                                                                         again.Stop()
-                                                                         gjm.SearchBarButtonItem.PerformClick()
-                                                                     End Sub
-                                              again.Start()
-                                              gjm.SearchBarButtonItem.PerformClick()
-                                          End Using
-                                          f.Close()
-                                      End Sub)
+        Import(0, #5/10/2024#, #5/10/2024#, Sub(gjm)
+                                                Using again As New Timer With {.Interval = 1}
+                                                    AddHandler again.Tick, Sub()
+                                                                               again.Stop()
+                                                                               gjm.SearchBarButtonItem.PerformClick()
+                                                                           End Sub
+                                                    again.Start()
+                                                    gjm.SearchBarButtonItem.PerformClick()
+                                                End Using
+                                            End Sub)
         Assert.Equal({"Proceso Finalizado."}, UI.Messages)
         Assert.Single(Directory.GetFiles(folder, "Result_*"))
     End Sub
