@@ -134,6 +134,20 @@ Public Class GJLTests
     End Sub
 
     <Fact>
+    Public Sub Aceptar_AfterTenViews_NumbersTheNewOneEleven_SoRemovingTheTenthKeepsIt()
+        Db.ConfigureViews(Enumerable.Range(1, 10).Select(Function(i) "vw_" & i).ToArray())
+        OpenGJL(Sub(gjl)
+                    Capture(gjl, "localhost", "guardata", "guardata", "externa", "vw_clientes")
+                    gjl.OkSimpleButton.PerformClick()
+                    gjl.ProjectsGridView.ClearSelection()
+                    gjl.ProjectsGridView.SelectRow(9)
+                    gjl.RemoveProjectSimpleButton.PerformClick()
+                    Assert.Equal("1,2,3,4,5,6,7,8,9,11", Cells(gjl, "id"))
+                End Sub)
+        Assert.Empty(UI.Messages)
+    End Sub
+
+    <Fact>
     Public Sub LoadFieldsConfig_GivesTheFirstBindingFieldsOfTheSettingsFile_WritingTheDefaultWhereThereIsNone()
         File.Delete(xGDC460010.FileConfigName)
         Assert.Null(xGDC460010.LoadFieldsConfig())

@@ -161,10 +161,10 @@ Public Class xGDC460010
                     If dtconf.Rows.Count = 0 Then
                         dr("Id") = 1
                     Else
-                        ' The new Id is the current maximum plus one. With Ids 1 and 3 present,
-                        ' the new row gets 4. If the highest row is removed, its Id can be handed
-                        ' out again.
-                        dr("Id") = dtconf.Select("Id=max(Id)")(0).Item(0) + 1
+                        ' The new Id is the current maximum plus one, the Ids read as numbers, not
+                        ' as the column's text. With Ids 1 and 3 present, the new row gets 4. If the
+                        ' highest row is removed, its Id can be handed out again.
+                        dr("Id") = dtconf.Rows.Cast(Of DataRow).Max(Function(r) CInt(r("Id"))) + 1
                     End If
 
                     dr("Server") = ServerTextEdit.Text.Trim
@@ -216,7 +216,7 @@ Public Class xGDC460010
 
                 For Each item As Integer In selected
 
-                    Dim dr As DataRow() = dtconf.Select(String.Format("Id={0}", item))
+                    Dim dr As DataRow() = dtconf.Select(String.Format("Id='{0}'", item))
 
                     If dr.Count > 0 Then
                         For Each row As DataRow In dr
