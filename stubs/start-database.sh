@@ -3,7 +3,7 @@
 # program expects to find its servers. The user guardata (password guardata) owns the databases:
 #   master    empty, stands for SQL Server's own master database (Verificar conexión connects to it)
 #   guardata  the system database of project 1 in Projects.sys: the host program's tables below and
-#             Guardata's tables (001_ZalmeRel/src/Schema/Guardata.sql)
+#             Guardata's tables (ZalmeRel/Schema/Guardata.sql)
 #   pruebas   the same for project 2, which the tests use
 #   externa   an external system's database with sample comprobantes views
 # Safe to run again: a running server and existing databases are kept.
@@ -48,7 +48,7 @@ create table GeneralConfig (TipoFecha varchar(50) not null);
 insert into GeneralConfig values ('Fecha de Timbrado');
 create table SubSets (Id int not null primary key, Name varchar(100) not null);
 SQL
-    psql_as guardata $db < "$here/../001_ZalmeRel/src/Schema/Guardata.sql" ;;
+    psql_as guardata $db < "$here/../ZalmeRel/Schema/Guardata.sql" ;;
   externa)
     psql_as guardata externa <<'SQL'
 create table comprobantes (

@@ -86,7 +86,7 @@ Public Class GJMTests
     Public Sub ARowOfACompanyWithItsOwnConnection_GoesToThatCompanysDatabase()
         If Db.Scalar("master", "select count(*) from pg_database where datname = 't_estudio'") = 0 Then
             Db.Exec("master", "create database t_estudio")
-            Db.Exec("t_estudio", File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../001_ZalmeRel/src/Schema/Guardata.sql")) & "; create table GeneralConfig (TipoFecha varchar(50))")
+            Db.Exec("t_estudio", File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../ZalmeRel/Schema/Guardata.sql")) & "; create table GeneralConfig (TipoFecha varchar(50))")
         End If
         Db.Exec("t_estudio", "delete from gMaestra; delete from gComprobante")
         Db.Exec("pruebas", String.Format("insert into gCompCon values ('XAXX010101000', '{0}'), ('BBB010101BBB', '{1}')", Db.Cs("t_estudio"), Db.Cs("master")))
