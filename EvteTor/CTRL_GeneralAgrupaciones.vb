@@ -39,7 +39,7 @@ Public Class CTRL_GeneralAgrupaciones
         LoadComboInformation()
         ' Attached after LoadComboInformation, so a selection change raised while it runs reaches
         ' no handler here.
-        AddHandler comboChartType.SelectedIndexChanged, AddressOf comboBoxEdit2_SelectedIndexChanged
+        AddHandler comboChartType.SelectedIndexChanged, AddressOf comboChartType_SelectedIndexChanged
     End Sub
 
     ''' <summary>
@@ -52,7 +52,7 @@ Public Class CTRL_GeneralAgrupaciones
     ''' <summary>
     ''' The chart takes the view of the picked type.
     ''' </summary>
-    Private Sub comboBoxEdit2_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub comboChartType_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
         Select Case comboChartType.Text
             Case "Line" : chartControl1.SeriesTemplate.View = New DevExpress.XtraCharts.LineSeriesView()
             Case "Spline" : chartControl1.SeriesTemplate.View = New DevExpress.XtraCharts.SplineSeriesView()
@@ -63,7 +63,7 @@ Public Class CTRL_GeneralAgrupaciones
         End Select
     End Sub
 
-    Private Sub checkEdit1_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles checkShowPointLabels.CheckedChanged
+    Private Sub checkShowPointLabels_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles checkShowPointLabels.CheckedChanged
         Try
             ' Show/hide the point labels depending on the CheckBox's state: 
             chartControl1.SeriesTemplate.LabelsVisibility = If(checkShowPointLabels.Checked, DefaultBoolean.[True], DefaultBoolean.[False])
