@@ -2,7 +2,6 @@ Option Compare Text
 Imports DevExpress.Utils
 Imports DevExpress.XtraPivotGrid
 Imports System.Data
-Imports System.Globalization
 
 Public Class CTRL_GeneralAgrupaciones
     Public Event FocuserRowChanged(sender As Object, e As EventArgs)
@@ -104,9 +103,6 @@ Public Class CTRL_GeneralAgrupaciones
     Private Sub PivotGridControl1_CustomCellDisplayText(sender As Object, e As PivotCellDisplayTextEventArgs) Handles PivotGridControl1.CustomCellDisplayText
         Try
             If e.DataField.Caption = "Total" Then
-                Dim ci As CultureInfo = CultureInfo.CreateSpecificCulture("en-US")
-                Dim nfi As NumberFormatInfo = CType(ci.NumberFormat.Clone(), NumberFormatInfo)
-                nfi.CurrencyNegativePattern = 14
                 ' The thread's current culture drives this format. Negatives get a minus sign
                 ' rather than parentheses, and values below one drop the leading zero, so 0.5
                 ' shows as .50 with the currency symbol.

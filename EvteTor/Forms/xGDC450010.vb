@@ -108,8 +108,7 @@ Public Class xGDC450010
 
                 'Abrimos la configuración de la compañía
                 If result = DialogResult.Yes Then
-                    Dim EBookId As Integer = 0
-                    Dim BookInfo As New CLS_BookInfo
+                    Dim BookInfo As CLS_BookInfo
                     Dim BookBAL As New LORVAVEX.MINETRA.CoreFoundation.eBOOK.BusinessLayer.CLS_Book
                     BookInfo = BookBAL.GetBook("eFact_CompanyInfo")
                     Using frm As New LORVAVEX.MINETRA.WinForms.eBook.xEBC110014
@@ -193,7 +192,7 @@ Public Class xGDC450010
                 Next
             Else
                 Dim CompanyBAL As New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_CompaniaBAL
-                Dim CurrentCompanyInfo As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
+                Dim CurrentCompanyInfo As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
                 CurrentCompanyInfo = CompanyBAL.GetCompaniaInfo
 
                 ConfigLoadFrom = xGDC460010.LoadConfig
@@ -266,24 +265,16 @@ Public Class xGDC450010
     Private Sub Importar(RFC As String, Vista As String, BitacoraInfo As CLS_BitacoraInfo, GuidProceso As String, Optional fini As String = "", Optional ffin As String = "")
         Try
             Dim dtComprobantesError As New DataTable("ComprobantesError")
-            Dim _UUID01 = New DataColumn("uuid")
-            Dim _EstImport01 = New DataColumn("EstImport")
-            Dim _Procesado01 = New DataColumn("Procesado")
-            Dim _Message01 = New DataColumn("Message")
-            dtComprobantesError.Columns.Add(_UUID01)
-            dtComprobantesError.Columns.Add(_EstImport01)
-            dtComprobantesError.Columns.Add(_Procesado01)
-            dtComprobantesError.Columns.Add(_Message01)
+            dtComprobantesError.Columns.Add("uuid")
+            dtComprobantesError.Columns.Add("EstImport")
+            dtComprobantesError.Columns.Add("Procesado")
+            dtComprobantesError.Columns.Add("Message")
 
             Dim dtComprobantesImportados As New DataTable("ComprobantesImportados")
-            Dim _UUID03 = New DataColumn("uuid")
-            Dim _EstImport03 = New DataColumn("EstImport")
-            Dim _Procesado03 = New DataColumn("Procesado")
-            Dim _Message03 = New DataColumn("Message")
-            dtComprobantesImportados.Columns.Add(_UUID03)
-            dtComprobantesImportados.Columns.Add(_EstImport03)
-            dtComprobantesImportados.Columns.Add(_Procesado03)
-            dtComprobantesImportados.Columns.Add(_Message03)
+            dtComprobantesImportados.Columns.Add("uuid")
+            dtComprobantesImportados.Columns.Add("EstImport")
+            dtComprobantesImportados.Columns.Add("Procesado")
+            dtComprobantesImportados.Columns.Add("Message")
 
             Dim Response As Integer = 0
             ' Same flow as ImportarPorFiltroFecha, without a date column filter.
@@ -364,7 +355,6 @@ Public Class xGDC450010
                     objProject = DAL.GetProject(ProjectId)
                 End If
 
-                Dim msg As String = String.Empty
                 If Not objProject Is Nothing Then
                     If objProject.Id > 0 Then
                         'Cargar la configuracion de la empresa
@@ -421,7 +411,6 @@ Public Class xGDC450010
     Private Function VerifyIfFuncionExist(ByVal FunctionName As String) As Boolean
         Try
             Dim sBuilder As New System.Text.StringBuilder
-            Dim Result As Boolean
 
             With sBuilder
                 .AppendLine("IF EXISTS (SELECT * FROM sysobjects WHERE name='" & Replace(FunctionName, "'", "''") & "') BEGIN")
@@ -432,9 +421,7 @@ Public Class xGDC450010
                 .AppendLine("END")
             End With
 
-            Result = CType(LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar(sBuilder.ToString, LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString), Boolean)
-
-            Return Result
+            Return CType(LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar(sBuilder.ToString, LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString), Boolean)
         Catch ex As Exception
             Throw New Exception(String.Format("VerifyIfFuncionExist: {0}", ex.Message))
         End Try
@@ -449,14 +436,12 @@ Public Class xGDC450010
         ' defaults Valid wrote into it. A row is rejected at its first empty mandatory field, and
         ' later fields are not checked.
         Try
-            Dim dtComprobantesNew As New DataTable("ComprobantesNew")
-            dtComprobantesNew = dtComprobantes.Clone
+            Dim dtComprobantesNew As DataTable = dtComprobantes.Clone
 
             For Each Comprobante As DataRow In dtComprobantes.Rows
                 Try
 
 
-                    Dim NewComprobante As DataRow = dtComprobantes.NewRow
                     ' Check  mandatory fields and set not mandatory value to default value
                     Valid(Comprobante, "version", True)
                     Valid(Comprobante, "tipoComprobante", True)
@@ -546,7 +531,7 @@ Public Class xGDC450010
         ' Verificar Existencias de Empresa Emisora (RFC) y Receptora (RFC) en Configuración
         BitacoraInfo = New CLS_BitacoraInfo
         Dim CompConBAL As New CLS_ComConBAL
-        Dim CompConInfo As New List(Of CLS_CompConInfo)
+        Dim CompConInfo As List(Of CLS_CompConInfo)
 
         ' Objetos de Conexión Si son de Estudio
         Dim ConStrEmis As String = ""
@@ -610,9 +595,6 @@ Public Class xGDC450010
         Dim gComprobanteInfo As CLS_gComprobanteInfo = Nothing
         Dim gComprobanteBAL As New CLS_ComprobanteBAL
         Dim bitacoraBAL As New CLS_BitacoraBAL
-        Dim gTrasladosBAL As New CLS_gTrasladosBAL
-        Dim gRetencionesBAL As New CLS_gRetencionesBAL
-        Dim IoXMLBal As New CLS_IoXMLBAL
         ' Stays 0 for a new master. A positive value means the UUID already has a master whose Id
         ' is reused.
         Dim IdgMaestra As Integer = 0
@@ -1037,24 +1019,16 @@ Public Class xGDC450010
 
             ' Both tables need identical column names so the later Merge lines them up.
             Dim dtComprobantesError As New DataTable("ComprobantesError")
-            Dim _UUID01 = New DataColumn("uuid")
-            Dim _EstImport01 = New DataColumn("EstImport")
-            Dim _Procesado01 = New DataColumn("Procesado")
-            Dim _Message01 = New DataColumn("Message")
-            dtComprobantesError.Columns.Add(_UUID01)
-            dtComprobantesError.Columns.Add(_EstImport01)
-            dtComprobantesError.Columns.Add(_Procesado01)
-            dtComprobantesError.Columns.Add(_Message01)
+            dtComprobantesError.Columns.Add("uuid")
+            dtComprobantesError.Columns.Add("EstImport")
+            dtComprobantesError.Columns.Add("Procesado")
+            dtComprobantesError.Columns.Add("Message")
 
             Dim dtComprobantesImportados As New DataTable("ComprobantesImportados")
-            Dim _UUID03 = New DataColumn("uuid")
-            Dim _EstImport03 = New DataColumn("EstImport")
-            Dim _Procesado03 = New DataColumn("Procesado")
-            Dim _Message03 = New DataColumn("Message")
-            dtComprobantesImportados.Columns.Add(_UUID03)
-            dtComprobantesImportados.Columns.Add(_EstImport03)
-            dtComprobantesImportados.Columns.Add(_Procesado03)
-            dtComprobantesImportados.Columns.Add(_Message03)
+            dtComprobantesImportados.Columns.Add("uuid")
+            dtComprobantesImportados.Columns.Add("EstImport")
+            dtComprobantesImportados.Columns.Add("Procesado")
+            dtComprobantesImportados.Columns.Add("Message")
 
             Dim Response As Integer = 0
             ' Rows failing mandatory checks go straight into dtComprobantesError, so they are

@@ -139,7 +139,7 @@ Public Class xGDC460010
                 Next
 
                 Dim CompaniaBAl As LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_CompaniaBAL = New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_CompaniaBAL()
-                Dim CompaniaInfo As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo = New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo()
+                Dim CompaniaInfo As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
 
                 CompaniaInfo = CompaniaBAl.GetCompaniaInfo()
 
@@ -599,8 +599,7 @@ Public Class xGDC460010
             End With
 
             ' The query yields 1 or 0, which CBool turns into True or False.
-            Dim Existe As Boolean = CBool(SqlHelper.ExecuteScalar(query.ToString, LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString))
-            Return Existe
+            Return CBool(SqlHelper.ExecuteScalar(query.ToString, LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString))
 
         Catch ex As Exception
             Throw New Exception(String.Format("VerifyIfFuncionExist: {0}", ex.Message))

@@ -84,13 +84,4 @@ Public Class CLS_ComConBAL
         End Try
     End Function
 End Class
-
-Public Class CLS_gTrasladosBAL
-End Class
-
-Public Class CLS_gRetencionesBAL
-End Class
-
-Public Class CLS_IoXMLBAL
-End Class
 End Namespace

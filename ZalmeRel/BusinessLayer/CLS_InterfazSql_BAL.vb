@@ -273,7 +273,7 @@ Namespace BusinessLayer
         ''' no match or no server configs, so 0 means "not found" to callers.
         ''' </summary>
         Public Shared Function FindFirstConfigIdByKey(ByVal FileConfigName As String, ByVal ConfigKey As String) As Integer
-            Dim info As New CLS_ExternalTable_Info : If (info Is Nothing) Then info = New CLS_ExternalTable_Info
+            Dim info As New CLS_ExternalTable_Info
             info = info.LoadOrSaveFromFile(FileConfigName)
 
             Dim infoServerConfig As CLS_ExternalTable_InfoServerConfig = Nothing
@@ -456,7 +456,7 @@ Namespace BusinessLayer
         ''' Id and this Key. A missing or empty ServerConfig list gives False.
         ''' </summary>
         Public Shared Function ConfigExists(FileConfigName As String, ConfigId As Integer, ConfigKey As String) As Boolean
-            Dim info As New CLS_ExternalTable_Info : If (info Is Nothing) Then info = New CLS_ExternalTable_Info
+            Dim info As New CLS_ExternalTable_Info
             info = info.LoadOrSaveFromFile(FileConfigName)
 
             Dim infoServerConfig As CLS_ExternalTable_InfoServerConfig = Nothing
